@@ -97,7 +97,6 @@ Public Class Launch
 
     ' The file that Form1 saves into, beside AppSettingsVB.exe (the runner's own domain may load a shadow copy).
     Public Shared ReadOnly ConfigFile As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AppSettingsVB.exe.config")
-    Private form As Form1
 
     Public Shared Function Open() As Launch
         Dim setup As New AppDomainSetup With {.ApplicationBase = AppDomain.CurrentDomain.BaseDirectory, .ConfigurationFile = ConfigFile}
@@ -116,12 +115,10 @@ Public Class Launch
         Return title
     End Function
 
-    ' Runs test on a Form1 shown in this launch's domain.
+    ' Shows a Form1 in this launch's domain and runs test on it.
     Public Function Run(ByVal test As Func(Of Form1, Object)) As Object
-        If form Is Nothing Then
-            form = New Form1
-            form.Show()
-        End If
+        Dim form As New Form1
+        form.Show()
         Return test(form)
     End Function
 End Class
