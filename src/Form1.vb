@@ -73,6 +73,10 @@ Public Class Form1
         ' This is the file ConfigurationSettings reads at start. Values saved here show up only on
         ' the next launch, because AppSettings keeps what it loaded.
         configFile = Assembly.GetExecutingAssembly.Location & ".config"
+        ' Without the file, nothing is saved.
+        If Not System.IO.File.Exists(configFile) Then
+            Exit Sub
+        End If
         config.Load(configFile)
 
         ' save to config file
@@ -103,8 +107,10 @@ Public Class Form1
             appSettings.AppendChild(setting)
         End If
 
+        ' A minimized window's own bounds lie off screen, so its normal bounds are saved instead.
+        Dim bounds As Rectangle = If(Me.WindowState = FormWindowState.Minimized, Me.RestoreBounds, Me.Bounds)
         ' Stored as "left,top", e.g. "120,80", the format ReadAndApplySettings splits.
-        setting.Attributes("value").Value = String.Format("{0},{1}", Me.Left, Me.Top)
+        setting.Attributes("value").Value = String.Format("{0},{1}", bounds.Left, bounds.Top)
 
         xpath = "configuration/appSettings/add[@key='LastSize']"
         settings = config.SelectNodes(xpath)
@@ -124,7 +130,7 @@ Public Class Form1
             appSettings.AppendChild(setting)
         End If
 
-        setting.Attributes("value").Value = String.Format("{0},{1}", Me.Width, Me.Height)
+        setting.Attributes("value").Value = String.Format("{0},{1}", bounds.Width, bounds.Height)
 
         config.Save(configFile)
     End Sub

@@ -78,6 +78,13 @@ Public Class Form1Tests
                               Return Nothing
                           End Function)
         Assert.Equal("<configuration></configuration>", File.ReadAllText(Launch.ConfigFile))
+        ' Nor without the file itself, and closing doesn't fail.
+        File.Delete(Launch.ConfigFile)
+        Launch.Open().Run(Function(f)
+                              f.Close()
+                              Return Nothing
+                          End Function)
+        Assert.False(File.Exists(Launch.ConfigFile))
     End Sub
 
     <Fact>
