@@ -40,14 +40,14 @@ Public Class Form1
     Private Sub ReadAndApplySettings()
 
         ' usual ways
-        Dim settingString As String = System.Configuration.ConfigurationSettings.AppSettings("LastLeftTopPosition")
+        Dim positionString As String = System.Configuration.ConfigurationSettings.AppSettings("LastLeftTopPosition")
         Dim sizeString As String = System.Configuration.ConfigurationSettings.AppSettings("LastSize")
 
         Dim settingPieces As String() = Nothing
         ' A missing key keeps the designer's position. A value without a comma, or with
         ' non-numeric parts, throws during Load.
-        If Not settingString Is Nothing Then
-            settingPieces = settingString.Split(","c)
+        If Not positionString Is Nothing Then
+            settingPieces = positionString.Split(","c)
             Dim x As Integer = Convert.ToInt32(settingPieces(0))
             Dim y As Integer = Convert.ToInt32(settingPieces(1))
             Me.Location = New Point(x, y)
